@@ -170,10 +170,9 @@ Partial Public Class Form2
             End With
 
             getMemoryData()
-            ' Blocks until the screensaver ends. Any failure, including reading the figures, is
-            ' swallowed.
+            ' Blocks until the screensaver ends, and leaves the process open for Timer2 to read
+            ' HasExited. Any failure, including reading the figures, is swallowed.
             objProcess.WaitForExit()
-            objProcess.Close()
 
         Catch
         End Try
@@ -305,7 +304,7 @@ Partial Public Class Form2
                 line = s_array(i)
                 ' Entries shorter than three characters, such as an empty one, are skipped.
                 If line.Length >= 3 Then
-                    ListBox2.Items.Add(line.Substring(line.LastIndexOf("\") + 1))
+                    ListBox2.Items.Add(System.IO.Path.GetFileName(line))
                     ListBox4.Items.Add(line)
                 End If
             Next
@@ -401,6 +400,8 @@ Partial Public Class Form2
         End Try
     End Sub
     Public Sub getMemoryData()
+        ' The figures are those of the saver ShellandWait started.
+        Dim Process1 As Process = objProcess
         With lstMemoryData
             .Items.Add("NonpagedSystemMemorySize: " & Process1.NonpagedSystemMemorySize.ToString())
             .Items.Add("PagedMemorySize: " & Process1.PagedMemorySize.ToString())
@@ -501,8 +502,9 @@ Partial Public Class Form2
         End Try
     End Sub
     Private Sub Form2_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' Closing is always cancelled. The program ends only through Application.Exit in CleanUp
-        ' or CleanUp2, after the copies are deleted.
+        ' This close is cancelled and the handler removed, so the program ends through
+        ' Application.Exit in CleanUp or CleanUp2, after the copies are deleted.
+        RemoveHandler Me.Closing, AddressOf Form2_Closing
         e.Cancel = True
         Try
             objProcess.Kill()
@@ -567,7 +569,7 @@ Partial Public Class Form2
 
                 For i As Integer = 0 To files.Length - 1
                     Dim line As String = files(i)
-                    ListBox2.Items.Add(line.Substring(line.LastIndexOf("\") + 1))
+                    ListBox2.Items.Add(System.IO.Path.GetFileName(line))
                     ListBox4.Items.Add(line)
                 Next
 
@@ -652,7 +654,7 @@ Partial Public Class Form2
         End Try
     End Sub
     Private Sub ListBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ListBox2.SelectedIndexChanged
-        Button4.Enabled = ListBox2.SelectedIndex >= 0
+        Button7.Enabled = ListBox2.SelectedIndex >= 0
         Try
             Dim w, hx As Double
 
