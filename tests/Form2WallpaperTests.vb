@@ -10,9 +10,13 @@ Public Class Form2WallpaperTests
                            End Function)
     End Function
 
-    ''' <summary>Clicks Add and picks the files in Mono's file dialog: their names typed into its file name box, then Open.</summary>
+    ''' <summary>
+    ''' Clicks Add and picks the files in Mono's file dialog, opened in their folder: their names typed
+    ''' into its file name box, then Open.
+    ''' </summary>
     Private Shared Sub Add(dialog As FormRun, ParamArray files() As String)
         Dim picker As OpenFileDialog = CType(dialog.Form, Form2).OpenFileDialog1
+        picker.InitialDirectory = Path.GetDirectoryName(files(0))
         Dim part As Func(Of String, Object) = Function(name) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker)
         dialog.Post(Sub() CType(dialog.Form, Form2).Button4.PerformClick())
         dialog.WaitUntil(Function() part("form") IsNot Nothing AndAlso CType(part("form"), Form).Visible, "the file dialog shows")
