@@ -162,10 +162,10 @@ Public Class Form1
                 'config file is locked for other programs 
                 'such as all regular programs like notepad
                 sr.Close()
-                ' Index 0 holds the on/off flag and the last part is empty after the trailing
-                ' comma, so the pick spans 1 to Length - 2. "1,a.jpg,b.jpg," yields 1 or 2. A
-                ' single part makes Next throw, and the empty Catch ignores it.
-                Dim randomImageNumber As Integer = randomObject.Next(1, ImgNames.Length - 1)
+                ' Index 0 holds the on/off flag and the settings dialog writes no comma after the
+                ' last picture, so the pick spans 1 to Length - 1. "1,a.jpg,b.jpg" yields 1 or 2. A
+                ' flag alone leaves index 1 out of range, and the empty Catch ignores it.
+                Dim randomImageNumber As Integer = randomObject.Next(1, ImgNames.Length)
                 ' The wallpaper changes only when the flag field is exactly "1".
                 If (ImgNames(0).Equals("1")) Then
                     ChangeWallPaper(ImgNames(randomImageNumber))

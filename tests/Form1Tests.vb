@@ -54,10 +54,18 @@ Public Class Form1Tests
             home.Saver("WalletPhotoScreenSaver")
             Dim pictures As String = home.Picture("one.png", 30, 20) & "," & home.Picture("two.png", 20, 30)
             home.WriteData("configfile", "plain,")
+            ' As the settings dialog writes it: no comma after the last picture. Every picture comes up.
             home.WriteData("wallpaper", "1," & pictures)
-            Assert.Contains("SystemParametersInfo: wallpaper " & home.Home & "/.config\ixveren\WalletphotoScreenSaver\wp.bmp", home.Run("/s"))
-            ' GDI+ maps no backslashes, so the picture lands in HOME under that one file name.
-            Assert.True(New DirectoryInfo(home.Home).GetFiles("*wp.bmp").Single().Length > 30 * 20 * 3)
+            Dim widthsShown As New HashSet(Of Integer)
+            For i As Integer = 1 To 20
+                Assert.Contains("SystemParametersInfo: wallpaper " & home.Home & "/.config\ixveren\WalletphotoScreenSaver\wp.bmp", home.Run("/s"))
+                ' GDI+ maps no backslashes, so the picture lands in HOME under that one file name.
+                Using wallpaper As New Bitmap(New DirectoryInfo(home.Home).GetFiles("*wp.bmp").Single().FullName)
+                    widthsShown.Add(wallpaper.Width)
+                End Using
+                If widthsShown.Count = 2 Then Exit For
+            Next
+            Assert.Equal({20, 30}, widthsShown.OrderBy(Function(w) w))
 
             home.WriteData("wallpaper", "0," & pictures)
             Assert.DoesNotContain("SystemParametersInfo", home.Run("/s"))
