@@ -44,7 +44,7 @@ Public Class Form1
         Label1.Text = ""
         For Each f As FileInfo In filesname
             ' The extension test is case-sensitive, so only lowercase ".scr" files are listed.
-            If f.Extension = ".scr" And Not f.Name.Equals(scrName.ToLower) Then
+            If f.Extension = ".scr" And Not f.Name.ToLower.Equals(scrName) Then
                 Label1.Text &= f.Name & ","
             End If
         Next
@@ -186,7 +186,11 @@ Public Class Form1
             Dim sFile As String = newFolder & "\wp.bmp"
             Dim img As System.Drawing.Image
             img = System.Drawing.Image.FromFile(f)
-            img.Save(sFile, System.Drawing.Imaging.ImageFormat.Bmp)
+            Try
+                img.Save(sFile, System.Drawing.Imaging.ImageFormat.Bmp)
+            Finally
+                img.Dispose()
+            End Try
             ' 3 is SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE (1 Or 2), so the setting persists
             ' and running programs are told of the change.
             SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, sFile, 3)
