@@ -19,11 +19,14 @@ Public Class Form1Tests
     <Fact>
     Public Sub RunFallsBackToAnySaverOfThePicturesFolder()
         Using home As New TestHome()
-            File.Copy(TestHome.Exe, Path.Combine(home.Pictures, "CaldeRa.scr"))
+            ' This program's own file, with its mixed-case name, logs "CaldeRa" if it is started.
+            home.Saver("CaldeRa")
             home.Saver("only")
             ' No configfile: any .scr of the Pictures folder but CaldeRa.scr.
-            home.Run("/s")
-            Assert.Equal({"only ", "only  ended"}, home.SaverLog())
+            For i As Integer = 1 To 3
+                home.Run("/s")
+            Next
+            Assert.Equal({"only ", "only  ended", "only ", "only  ended", "only ", "only  ended"}, home.SaverLog())
             ' A configfile whose saver is gone falls back the same way.
             File.Delete(Path.Combine(home.Home, "log"))
             home.WriteData("configfile", "gone,")
