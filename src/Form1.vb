@@ -191,9 +191,8 @@ Public Class Form1
             Finally
                 img.Dispose()
             End Try
-            ' 3 is SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE (1 Or 2), so the setting persists
-            ' and running programs are told of the change.
-            SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, sFile, 3)
+            ' The setting persists and running programs are told of the change.
+            SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, sFile, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE)
             sFile = Nothing
             img = Nothing
 
