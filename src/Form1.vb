@@ -6,7 +6,7 @@ Public Class Form1
 
     'Declare components
     Private path As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\ixveren\MITENIX Random Screen Saver Starter"
-    Private path1 As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+    Private picturesPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
     Private randomObject As New Random()
     Declare Auto Function SystemParametersInfo Lib "user32.dll" Alias "SystemParametersInfo" (ByVal uAction As Integer, ByVal uParam As Integer, ByVal lpvParam As String, ByVal fuWinIni As Integer) As Integer
     Private Const SPI_SETDESKWALLPAPER = 20
@@ -34,7 +34,7 @@ Public Class Form1
     ''' </summary>
     Private Function GetRamdomScrName()
         ' Make an object of type DirectoryInfo using path 
-        Dim dir As New DirectoryInfo(path1)
+        Dim dir As New DirectoryInfo(picturesPath)
         ' Collect list of FileInfo structures of objects in the DirectoryInfo  
         Dim filesname() As FileInfo = dir.GetFiles()
         Dim scrName As String = "CaldeRa.scr".ToLower
@@ -54,7 +54,7 @@ Public Class Form1
         ' With no match the only part is empty, and the result is the folder path with a trailing
         ' backslash.
         c = randomObject.Next(0, ImgNames.Length - 1)
-        GetRamdomScrName = path1 & "\" & ImgNames(c)
+        GetRamdomScrName = picturesPath & "\" & ImgNames(c)
     End Function
     Private Function GetColor()
         ' Each channel lies in 0 to 254 because the upper bound is exclusive.
@@ -94,10 +94,10 @@ Public Class Form1
                     ' The same trailing-comma rule applies here: "a,b," has three parts and yields
                     ' index 0 or 1.
                     Dim randomImageNumber As Integer = GetImageNumber(ImgNames.Length - 1)
-                    If Not System.IO.File.Exists(path1 & "\" & ImgNames(randomImageNumber) & ".scr") Then
+                    If Not System.IO.File.Exists(picturesPath & "\" & ImgNames(randomImageNumber) & ".scr") Then
                         ScrName = GetRamdomScrName()
                     Else
-                        ScrName = path1 & "\" & ImgNames(randomImageNumber) & ".scr"
+                        ScrName = picturesPath & "\" & ImgNames(randomImageNumber) & ".scr"
                     End If
                     sFile = Nothing
                     ImgNames = Nothing
@@ -127,7 +127,7 @@ Public Class Form1
 
                 ' The path match is exact and case-sensitive, and only this saver skips the
                 ' wallpaper change.
-                If Not (ScrName.Equals(path1 & "\WalletPhotoScreenSaver.scr")) Then
+                If Not (ScrName.Equals(picturesPath & "\WalletPhotoScreenSaver.scr")) Then
                     Call CurentFileList()
                 End If
                 Application.Exit()

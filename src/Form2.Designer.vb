@@ -21,7 +21,7 @@ Partial Class Form2
         ' The data folder is the one Form1 reads; the dialog writes configfile, wallpaper and its
         ' .exe copies there.
         path = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\ixveren\MITENIX Random Screen Saver Starter"
-        path1 = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+        picturesPath = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
         System.IO.Directory.CreateDirectory(path)
         codePath = path & "\productcode"
         codePath1 = path & "\trialstart"

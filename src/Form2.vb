@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Partial Public Class Form2
     Inherits System.Windows.Forms.Form
 
-    Private path, path1, oldFileName As String
+    Private path, picturesPath, oldFileName As String
     Private objProcess As System.Diagnostics.Process
     Private fileName As String
     Private showNames(), realNames() As String
@@ -33,7 +33,7 @@ Partial Public Class Form2
 
         ' Order matters: the files must be listed and renamed before the saved selection can be
         ' matched against the list items.
-        SetFileList(path1)
+        SetFileList(picturesPath)
         ReadConfigFile()
         Check_License()
 
@@ -73,7 +73,7 @@ Partial Public Class Form2
         Try
             ' File.Copy fails when the copy already exists. The error is ignored and the existing
             ' copy is used. The .exe copy is what gets started and later deleted.
-            System.IO.File.Copy(path1 + "\" + fileName + ".scr", path + "\" + fileName + ".exe")
+            System.IO.File.Copy(picturesPath + "\" + fileName + ".scr", path + "\" + fileName + ".exe")
         Catch
         End Try
 
