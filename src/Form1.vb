@@ -26,8 +26,8 @@ Public Class Form1
     ''' <summary>
     ''' Returns a value from 0 to i - 1, because the upper bound of Random.Next is exclusive.
     ''' </summary>
-    Private Function GetImageNumber(ByVal i As Integer)
-        GetImageNumber = randomObject.Next(0, i)
+    Private Function GetScrNumber(ByVal i As Integer)
+        GetScrNumber = randomObject.Next(0, i)
     End Function
     ''' <summary>
     ''' Picks a random .scr file from the pictures folder, leaving out this program's own file.
@@ -48,13 +48,13 @@ Public Class Form1
                 Label1.Text &= f.Name & ","
             End If
         Next
-        Dim ImgNames() As String = Regex.Split(Label1.Text, ",")
+        Dim ScrNames() As String = Regex.Split(Label1.Text, ",")
         ' The list ends with a comma, so the last split part is empty, and Length - 1 as the
         ' exclusive bound leaves it out. "a.scr,b.scr," gives three parts and an index of 0 or 1.
         ' With no match the only part is empty, and the result is the folder path with a trailing
         ' backslash.
-        c = randomObject.Next(0, ImgNames.Length - 1)
-        GetRamdomScrName = picturesPath & "\" & ImgNames(c)
+        c = randomObject.Next(0, ScrNames.Length - 1)
+        GetRamdomScrName = picturesPath & "\" & ScrNames(c)
     End Function
     Private Function GetColor()
         ' Each channel lies in 0 to 254 because the upper bound is exclusive.
@@ -81,27 +81,27 @@ Public Class Form1
                 ' The config file holds comma-terminated saver names without the ".scr" extension,
                 ' looked up in the pictures folder.
                 Dim sFile As String = path & "\configfile"
-                Dim ImgNames() As String
+                Dim ScrNames() As String
                 'Creating a new StreamReader object
                 Dim sr As New StreamReader(sFile)
                 'Reading contents of the file
-                ImgNames = Regex.Split(sr.ReadToEnd(), ",")
+                ScrNames = Regex.Split(sr.ReadToEnd(), ",")
                 'Closing StreamReader, if it is not closed then 
                 'config file is locked for other programs 
                 'such as all regular programs like notepad
                 sr.Close()
-                If ImgNames.Length - 1 >= 1 Then
+                If ScrNames.Length - 1 >= 1 Then
                     ' The same trailing-comma rule applies here: "a,b," has three parts and yields
                     ' index 0 or 1.
-                    Dim randomImageNumber As Integer = GetImageNumber(ImgNames.Length - 1)
-                    If Not System.IO.File.Exists(picturesPath & "\" & ImgNames(randomImageNumber) & ".scr") Then
+                    Dim randomScrNumber As Integer = GetScrNumber(ScrNames.Length - 1)
+                    If Not System.IO.File.Exists(picturesPath & "\" & ScrNames(randomScrNumber) & ".scr") Then
                         ScrName = GetRamdomScrName()
                     Else
-                        ScrName = picturesPath & "\" & ImgNames(randomImageNumber) & ".scr"
+                        ScrName = picturesPath & "\" & ScrNames(randomScrNumber) & ".scr"
                     End If
                     sFile = Nothing
-                    ImgNames = Nothing
-                    randomImageNumber = Nothing
+                    ScrNames = Nothing
+                    randomScrNumber = Nothing
                 Else
                     ScrName = GetRamdomScrName()
                     Me.Label1.Text = "ixveren" & vbNewLine & "Random" & vbNewLine & "Screen Saver" & vbNewLine & "Starter"
@@ -128,7 +128,7 @@ Public Class Form1
                 ' The path match is exact and case-sensitive, and only this saver skips the
                 ' wallpaper change.
                 If Not (ScrName.Equals(picturesPath & "\WalletPhotoScreenSaver.scr")) Then
-                    Call CurentFileList()
+                    Call ChangeToRandomWallPaper()
                 End If
                 Application.Exit()
 
@@ -148,7 +148,7 @@ Public Class Form1
         GC.Collect() 'hopefully free up some of that memory
     End Sub
 
-    Private Sub CurentFileList()
+    Private Sub ChangeToRandomWallPaper()
         If System.IO.File.Exists(path & "\wallpaper") Then
 
             Try
