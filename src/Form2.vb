@@ -11,7 +11,7 @@ Partial Public Class Form2
     ''' Lists the .scr files in p by name without extension, skipping CaldeRa.scr.
     ''' </summary>
     Private Sub SetFileList(ByVal p As String)
-        Dim ff As String = "CaldeRa.scr"
+        Dim scrName As String = "CaldeRa.scr"
         Dim di As System.IO.DirectoryInfo
         Dim fia() As System.IO.FileInfo
         Dim fi As System.IO.FileInfo
@@ -21,7 +21,7 @@ Partial Public Class Form2
         fia = di.GetFiles()
 
         For Each fi In fia
-            If fi.Extension = ".scr" And Not fi.Name.Equals(ff) Then
+            If fi.Extension = ".scr" And Not fi.Name.Equals(scrName) Then
                 tmp = fi.Name
                 ' Cuts at the last dot only, so "My.Saver.scr" becomes "My.Saver".
                 tmp = tmp.Substring(0, tmp.LastIndexOf("."))
@@ -217,7 +217,7 @@ Partial Public Class Form2
     ''' delete fails, the old copy is left for the .exe sweep in CleanUp. On the first selection
     ''' oldFileName is Nothing, so the path is the folder itself and File.Exists returns False.
     ''' </summary>
-    Private Sub Timer3_Tick_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
+    Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
 
         If System.IO.File.Exists(path + "\" + oldFileName) Then
             Try
@@ -448,7 +448,7 @@ Partial Public Class Form2
         ' Later Timer2 ticks now call CleanUp again instead of restarting the preview, so a failed
         ' deletion is retried until it succeeds.
         RemoveHandler Timer2.Tick, AddressOf Timer2_Tick
-        AddHandler Timer2.Tick, AddressOf Timer3_Tick
+        AddHandler Timer2.Tick, AddressOf CleanUpAgain_Tick
 
         Try
             Dim di As System.IO.DirectoryInfo
@@ -495,8 +495,8 @@ Partial Public Class Form2
 
             Application.Exit()
         Catch Exp As Exception
-            ' Retry cleanup every 400 ms. Each tick goes through Timer3_Tick back to CleanUp, and
-            ' the window stays open until every copy is gone.
+            ' Retry cleanup every 400 ms. Each tick goes through CleanUpAgain_Tick back to CleanUp,
+            ' and the window stays open until every copy is gone.
             Timer2.Interval = 400
             Timer2.Enabled = True
         End Try
@@ -514,7 +514,7 @@ Partial Public Class Form2
         CleanUp()
 
     End Sub
-    Private Sub Timer3_Tick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CleanUpAgain_Tick(ByVal sender As Object, ByVal e As EventArgs)
         CleanUp()
     End Sub
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
