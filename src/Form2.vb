@@ -401,24 +401,23 @@ Partial Public Class Form2
     End Sub
     Public Sub getMemoryData()
         ' The figures are those of the saver ShellandWait started.
-        Dim Process1 As Process = objProcess
         With lstMemoryData
-            .Items.Add("NonpagedSystemMemorySize: " & Process1.NonpagedSystemMemorySize.ToString())
-            .Items.Add("PagedMemorySize: " & Process1.PagedMemorySize.ToString())
-            .Items.Add("PagedSystemMemorySize: " & Process1.PagedSystemMemorySize.ToString())
-            .Items.Add("PeakPagedMemorySize: " & Process1.PeakPagedMemorySize.ToString())
-            .Items.Add("PeakVirtialMemorySize: " & Process1.PeakVirtualMemorySize.ToString())
-            .Items.Add("PeakWorkingSet: " & Process1.PeakWorkingSet.ToString())
-            .Items.Add("PrivateMemorySize: " & Process1.PrivateMemorySize.ToString())
-            .Items.Add("PrivilegedProcessorTime: " & Process1.PrivilegedProcessorTime.ToString())
-            .Items.Add("TotalProcessorTime: " & Process1.TotalProcessorTime.ToString())
-            .Items.Add("UserProcessorTime: " & Process1.UserProcessorTime.ToString())
-            .Items.Add("VirtualMemorySize: " & Process1.VirtualMemorySize.ToString())
-            .Items.Add("WorkingSet: " & Process1.WorkingSet.ToString())
-            .Items.Add("Arguments: " & Process1.StartInfo.Arguments.ToString())
-            .Items.Add(": " & Process1.Id)
-            .Items.Add(": " & Process1.Responding)
-            .Items.Add(": " & Process1.HasExited)
+            .Items.Add("NonpagedSystemMemorySize: " & objProcess.NonpagedSystemMemorySize.ToString())
+            .Items.Add("PagedMemorySize: " & objProcess.PagedMemorySize.ToString())
+            .Items.Add("PagedSystemMemorySize: " & objProcess.PagedSystemMemorySize.ToString())
+            .Items.Add("PeakPagedMemorySize: " & objProcess.PeakPagedMemorySize.ToString())
+            .Items.Add("PeakVirtialMemorySize: " & objProcess.PeakVirtualMemorySize.ToString())
+            .Items.Add("PeakWorkingSet: " & objProcess.PeakWorkingSet.ToString())
+            .Items.Add("PrivateMemorySize: " & objProcess.PrivateMemorySize.ToString())
+            .Items.Add("PrivilegedProcessorTime: " & objProcess.PrivilegedProcessorTime.ToString())
+            .Items.Add("TotalProcessorTime: " & objProcess.TotalProcessorTime.ToString())
+            .Items.Add("UserProcessorTime: " & objProcess.UserProcessorTime.ToString())
+            .Items.Add("VirtualMemorySize: " & objProcess.VirtualMemorySize.ToString())
+            .Items.Add("WorkingSet: " & objProcess.WorkingSet.ToString())
+            .Items.Add("Arguments: " & objProcess.StartInfo.Arguments.ToString())
+            .Items.Add(": " & objProcess.Id)
+            .Items.Add(": " & objProcess.Responding)
+            .Items.Add(": " & objProcess.HasExited)
 
         End With
     End Sub
@@ -588,7 +587,7 @@ Partial Public Class Form2
 
             While i < ListBox2.SelectedIndices.Count
 
-                s = ListBox2.GetItemText(ListBox2.Items(CType(ListBox2.SelectedIndices(i).ToString, Integer))).ToString
+                s = ListBox2.GetItemText(ListBox2.Items(ListBox2.SelectedIndices(i)))
                 c = ListBox4.FindString(s)
                 i += 1
 
