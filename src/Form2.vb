@@ -127,7 +127,10 @@ Partial Public Class Form2
             objProcess.EnableRaisingEvents = True
             objProcess.Start()
         Catch
-            objProcess.Kill()
+            Try
+                objProcess.Kill()
+            Catch
+            End Try
         End Try
     End Sub
     Public Sub ShellandWait(ByVal ProcessPath As String, ByVal arg As String)
@@ -206,10 +209,13 @@ Partial Public Class Form2
     End Sub
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 
-        If objProcess.HasExited Then
-            startMini()
-            Timer2.Enabled = False
-        End If
+        Try
+            If objProcess.HasExited Then
+                startMini()
+                Timer2.Enabled = False
+            End If
+        Catch
+        End Try
 
     End Sub
     ''' <summary>
@@ -447,6 +453,7 @@ Partial Public Class Form2
         ' Later Timer2 ticks now call CleanUp again instead of restarting the preview, so a failed
         ' deletion is retried until it succeeds.
         RemoveHandler Timer2.Tick, AddressOf Timer2_Tick
+        RemoveHandler Timer2.Tick, AddressOf CleanUpAgain_Tick
         AddHandler Timer2.Tick, AddressOf CleanUpAgain_Tick
 
         Try
@@ -535,7 +542,11 @@ Partial Public Class Form2
         ListBox1.Items.Clear()
         Dim fileVersion As FileVersionInfo
         ' Reads the version data from the .exe copy in path.
-        fileVersion = System.Diagnostics.FileVersionInfo.GetVersionInfo(path & "\" & fileName)
+        Try
+            fileVersion = System.Diagnostics.FileVersionInfo.GetVersionInfo(path & "\" & fileName)
+        Catch
+            Exit Sub
+        End Try
 
         TextBox1.Text = fileVersion.ProductName
         TextBox2.Text = fileVersion.InternalName

@@ -111,6 +111,21 @@ Public Class Form2SaversTests
     End Sub
 
     <Fact>
+    Public Sub AListedSaverWithoutItsFileLeavesTheDialogWorking()
+        Using home As New TestHome()
+            home.Saver("s")
+            Using dialog As New FormRun(Function() New Form2())
+                Choose(dialog, "Screen Saver 2")
+                dialog.Act(Sub() CType(dialog.Form, Form2).Button1.PerformClick())
+                dialog.Act(Sub() CType(dialog.Form, Form2).Button3.PerformClick())
+                Assert.False(dialog.Ended(2), "the dialog ended")
+                Choose(dialog, "s")
+                dialog.WaitUntil(Function() home.SaverLog().Contains("s /p"), "the preview starts")
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChoosingASaverCopiesItAndPreviewsItInPanel1()
         Using home As New TestHome()
             File.Copy(TestHome.Exe, Path.Combine(home.Pictures, "Copied.scr"))
